@@ -327,7 +327,7 @@ Public Class AddDxf
             DimEntitis(36) = "42" '标注值
             DimEntitis(37) = PBaseLine.Length
             DimEntitis(38) = "1"
-            DimEntitis(39) = MyDim.TextString 'TextString替代文字，就是标注文字
+            DimEntitis(39) = MyDim.TextReplace 'TextReplace替代文字，就是标注文字
             DimEntitis(40) = "3"
             DimEntitis(41) = CTR.DimStyle '标注样式名
             ' AcDbAlignedDimension carries points 13 and 14, then AcDbRotatedDimension adds
@@ -728,7 +728,7 @@ Public Class AddDxf
             DimEntitis(32) = "42"
             DimEntitis(33) = PBaseLine.Length
             DimEntitis(34) = "1"
-            DimEntitis(35) = MyDim.TextString
+            DimEntitis(35) = MyDim.TextReplace
             DimEntitis(36) = "3"
             DimEntitis(37) = CTR.DimStyle '标注样式名
             DimEntitis(38) = "100"
@@ -1369,7 +1369,7 @@ Public Class AddDxf
         ArrowDim(40) = "5"
         ArrowDim(41) = Hex(Hn + 2)
         ArrowDim(42) = "330"
-        ArrowDim(43) = "11E"
+        ArrowDim(43) = TableHex
         ArrowDim(44) = "100"
         ArrowDim(45) = "AcDbEntity"
         ArrowDim(46) = "8"
@@ -1483,7 +1483,7 @@ Public Class AddDxf
         ArrowDim(40) = "5"
         ArrowDim(41) = Hex(Hn + 2)
         ArrowDim(42) = "330"
-        ArrowDim(43) = "11E"
+        ArrowDim(43) = TableHex
         ArrowDim(44) = "100"
         ArrowDim(45) = "AcDbEntity"
         ArrowDim(46) = "8"
@@ -1875,7 +1875,7 @@ Public Class AddDxf
         LineEntity1(5) = "1F"
         LineEntity1(6) = "100"
         LineEntity1(7) = "AcDbEntity"
-        LineEntity1(8) = "7"
+        LineEntity1(8) = "6"
         LineEntity1(9) = LineType
         LineEntity1(10) = "8"
         LineEntity1(11) = Layer
@@ -1922,7 +1922,7 @@ Public Class AddDxf
             LineEntity1(5) = "1F"
             LineEntity1(6) = "100"
             LineEntity1(7) = "AcDbEntity"
-            LineEntity1(8) = "7"
+            LineEntity1(8) = "6"
             LineEntity1(9) = LineType
             LineEntity1(10) = "8"
             LineEntity1(11) = Layer
@@ -1975,7 +1975,7 @@ Public Class AddDxf
         PlineStr(5) = "1F"
         PlineStr(6) = "100"
         PlineStr(7) = "AcDbEntity"
-        PlineStr(8) = "7"
+        PlineStr(8) = "6"
         PlineStr(9) = LineType
         PlineStr(10) = "8"
         PlineStr(11) = Layer
@@ -2027,7 +2027,7 @@ Public Class AddDxf
             PlineStr(5) = "1F"
             PlineStr(6) = "100"
             PlineStr(7) = "AcDbEntity"
-            PlineStr(8) = "7"
+            PlineStr(8) = "6"
             PlineStr(9) = LineType
             PlineStr(10) = "8"
             PlineStr(11) = Layer
@@ -2426,7 +2426,7 @@ Public Class AddDxf
         CircleStr(5) = "1F"
         CircleStr(6) = "100"
         CircleStr(7) = "AcDbEntity"
-        CircleStr(8) = "7"
+        CircleStr(8) = "6"
         CircleStr(9) = LineType
         CircleStr(10) = "8"
         CircleStr(11) = Layer
@@ -2480,7 +2480,7 @@ Public Class AddDxf
             CircleStr(5) = "1F"
             CircleStr(6) = "100"
             CircleStr(7) = "AcDbEntity"
-            CircleStr(8) = "7"
+            CircleStr(8) = "6"
             CircleStr(9) = LineType
             CircleStr(10) = "8"
             CircleStr(11) = Layer
