@@ -9,7 +9,7 @@ Module Program
 
     Sub Main(ByVal Args() As String)
         Dim CTR As New ControlDWG
-        CTR.DxfFile = DXF.AddDxf.GetDXFfile(If(Args.Length > 0, Args(0), "."))
+        CTR.DxfFile = DXF.AddDxf.GetDXFfile(IO.Path.GetFullPath(If(Args.Length > 0, Args(0), ".")))
         Dim ADXF As New DXF.AddDxf(CTR)
 
         ADXF.AddLine(New Double() {0, 0, 0}, New Double() {200, 0, 0}, "WideLine")
