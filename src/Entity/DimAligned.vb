@@ -61,7 +61,7 @@ Namespace Global.Entity
         Public ReadOnly Property TextPosition() As Double()
             Get
                 Dim E()() As Double = Ends()
-                Dim M() As Double = Moved(E(2), Direction(E(2), E(3)), DimLine.Length / 2)
+                Dim M() As Double = Moved(E(2), New Double() {E(3)(0) - E(2)(0), E(3)(1) - E(2)(1), E(3)(2) - E(2)(2)}, 0.5)
                 Return Moved(M, E(4), CTR.DimTextH)
             End Get
         End Property
