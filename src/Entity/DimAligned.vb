@@ -4,7 +4,7 @@ Namespace Global.Entity
     ''' left of Pt1 to Pt2 when positive, and runs from its left end to its right end.
     ''' </summary>
     Public Class DimAligned
-        Protected CTR As ControlDWG
+        Private CTR As ControlDWG
         Public BaseLine As Line
         ''' <summary>
         ''' False: BaseLine is in real units and is read through CTR.ChangeCoordinates.
