@@ -56,6 +56,7 @@ Public Class AddDxf
     ''' end point, or a base line shorter than 0.001, writes nothing and uses no handle.
     ''' </summary>
     Public Sub AddHV_Dim(ByVal MyDim As Entity.DimHV)
+        Using New InvariantNumbers
         If MyDim Is Nothing Then Exit Sub
 
         If MyDim.BaseLine Is Nothing Then Exit Sub
@@ -427,6 +428,7 @@ Public Class AddDxf
             Hn = Hn + 1
         End If
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加水平垂直标注
@@ -496,6 +498,7 @@ Public Class AddDxf
     ''' <param name="MyDim"></param>
     ''' <remarks></remarks>
     Public Sub AddAlignedDim(ByVal MyDim As Entity.DimAligned)
+        Using New InvariantNumbers
         ' Produces the same three-part output as AddHV_Dim, but the DIMENSION is written as an
         ' aligned type with no rotation group. The same null and 0.001 length checks apply.
         If MyDim Is Nothing Then Exit Sub
@@ -815,6 +818,7 @@ Public Class AddDxf
             Hn = Hn + 1
         End If
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加平行标注
@@ -880,6 +884,7 @@ Public Class AddDxf
     ''' <param name="mydim"></param>
     ''' <remarks></remarks>
     Public Sub AddCurveDim(ByVal mydim As Entity.DimCurve)
+        Using New InvariantNumbers
         ' Writes a curved dimension whose dimension line is a polyline. It exits without using a
         ' handle when the dimension or its line is missing, or when the line is shorter than
         ' 0.0001.
@@ -1193,6 +1198,7 @@ Public Class AddDxf
         DimEntitis.CopyTo(EntitiesARR, NUBlock + 1)
         ' One handle for the DIMENSION, so a curved dimension also consumes 13 handles.
         Hn = Hn + 1
+        End Using
     End Sub
 
     ''' <summary>
@@ -1853,6 +1859,7 @@ Public Class AddDxf
     ''' <param name="Line1">Entity.line 实体类型。包括起点，终点，所在图层，线型，线型比例</param>
     ''' <remarks></remarks>
     Public Sub AddLine(ByVal Line1 As Entity.Line)
+        Using New InvariantNumbers
 
         ' A missing line or end point is skipped without using a handle.
         If Line1 Is Nothing Then Exit Sub
@@ -1898,6 +1905,7 @@ Public Class AddDxf
         LineEntity1(27) = Line1.Pt2(2)
 
         CopyToEntities(LineEntity1)
+        End Using
     End Sub
     ''' <summary>
     ''' 添加直线
@@ -1905,6 +1913,7 @@ Public Class AddDxf
     ''' <param name="line1">Entity.line 实体类型。包括起点，终点，所在图层，线型，线型比例</param>
     ''' <remarks></remarks>
     Public Sub AddLine(ByVal line1 As Entity.Line())
+        Using New InvariantNumbers
 
         If line1 Is Nothing Then Exit Sub
 
@@ -1946,6 +1955,7 @@ Public Class AddDxf
             CopyToEntities(LineEntity1)
         Next
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一组相连的直接，用Pline定义（Lwpolyline)
@@ -1953,6 +1963,7 @@ Public Class AddDxf
     ''' <param name="Pline1">Pline1(0).Pt(0)为第一个环，Pline1(1).Pt(0)为第二个环......</param>
     ''' <remarks></remarks>
     Public Sub AddPLine(ByVal Pline1 As Entity.PLine)
+        Using New InvariantNumbers
         ' Pt1 and Pt2 must be set. The vertices written run from Pt(0) to Pt(PtNum-1).
         If Pline1 Is Nothing Then Exit Sub
         If Pline1.Pt1 Is Nothing Then Exit Sub
@@ -1999,6 +2010,7 @@ Public Class AddDxf
             PlineStr(22 + i * 4 + 3) = Pline1.Pt(i).Pt(1)
         Next
         CopyToEntities(PlineStr)
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一组封闭的直接，用Pline定义（Lwpolyline）
@@ -2006,6 +2018,7 @@ Public Class AddDxf
     ''' <param name="Pline1">PlineStr(0).Pt(0)为第一个环，PlineStr(1).Pt(0)为第二个环......</param>
     ''' <remarks></remarks>
     Public Sub AddPLine(ByVal Pline1 As Entity.PLine())
+        Using New InvariantNumbers
         If Pline1 Is Nothing Then Exit Sub
         Dim Mark As Integer = 128
         For j = 0 To UBound(Pline1)
@@ -2051,6 +2064,7 @@ Public Class AddDxf
             CopyToEntities(PlineStr)
         Next
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一个圆环
@@ -2060,6 +2074,7 @@ Public Class AddDxf
     ''' <param name="Layer">圆环所在的图层</param>
     ''' <remarks></remarks>
     Public Sub AddDonut(ByVal Point As Entity.Point, Optional ByVal Radius As Double = 0, Optional ByVal Layer As String = "Hatch")
+        Using New InvariantNumbers
         If Point Is Nothing Then Exit Sub
         If Point.Pt Is Nothing Then Exit Sub
 
@@ -2093,6 +2108,7 @@ Public Class AddDxf
 
         CopyToEntities(DonutArr)
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一组圆环，和直接一样每个环间不能有重叠部分
@@ -2114,6 +2130,7 @@ Public Class AddDxf
     ''' <param name="Radius">圆环半径</param>
     ''' <remarks></remarks>
     Public Sub AddDonut(ByVal Point() As Entity.Point, Optional ByVal Radius As Double = 0)
+        Using New InvariantNumbers
         If Point Is Nothing Then Exit Sub
         Dim Layer As String = "Hatch"
         If Radius = 0 Then Radius = 0.5 * CTR.ScaleK / 20
@@ -2159,6 +2176,7 @@ Public Class AddDxf
             CopyToEntities(DonutArr)
 
         Next
+        End Using
     End Sub
 
     ''' <summary>
@@ -2167,6 +2185,7 @@ Public Class AddDxf
     ''' <param name="Hatch">具体参见实体的定义ENTITY.HATCH</param>
     ''' <remarks></remarks>
     Public Sub AddHatch(ByVal Hatch As Entity.Hatch)
+        Using New InvariantNumbers
 
         ' The buffer holds 100001 strings, and each outline uses 36 + 10 × (PtNum - 1) + 34 of
         ' them. A closed square given as 5 points takes 110, so about 909 such outlines fill it.
@@ -2282,6 +2301,7 @@ Public Class AddDxf
             CopyToEntities(Mystr)
         End If
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一个圆
@@ -2289,6 +2309,7 @@ Public Class AddDxf
     ''' <param name="Circle">Entity.Circle 结构为Entity.Circle</param>
     ''' <remarks></remarks>
     Public Sub AddCircle(ByVal Circle As Entity.Circle)
+        Using New InvariantNumbers
         ' Circles with a radius at or below 0 are skipped. Group 48 takes Circle.LineTypeScale
         ' itself, not the scale GetLayer sets, and no line type group is written.
         If Circle Is Nothing OrElse Circle.Radius <= 0 Then Exit Sub
@@ -2327,6 +2348,7 @@ Public Class AddDxf
         CopyToEntities(CircleStr)
 
 
+        End Using
     End Sub
 
     ''' <summary>
@@ -2358,6 +2380,7 @@ Public Class AddDxf
     ''' <param name="Circle">Entity.Circle 实体类型。包括圆心，半径，所在图层，线型，线型比例</param>
     ''' <remarks></remarks>
     Public Sub AddCircle(ByVal Circle As Entity.Circle())
+        Using New InvariantNumbers
 
         ' Circle must not be Nothing. Entries with no centre or a radius up to 0.0001 are skipped.
         For i = 0 To UBound(Circle)
@@ -2397,6 +2420,7 @@ Public Class AddDxf
 
 
         Next
+        End Using
     End Sub
     ''' <summary>
     ''' 添加圆弧
@@ -2404,6 +2428,7 @@ Public Class AddDxf
     ''' <param name="Arc">Entity.Arc 定义中心，半径，起点角度，终点角度，所在图层，线型，线型比例</param>
     ''' <remarks></remarks>
     Public Sub AddArc(ByVal Arc As Entity.ARC)
+        Using New InvariantNumbers
 
         ' Angles are held in radians and written in degrees, so π/2 becomes 90. DXF draws the arc
         ' counter-clockwise from group 50 to group 51.
@@ -2451,6 +2476,7 @@ Public Class AddDxf
         CircleStr(29) = EA
         CopyToEntities(CircleStr)
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一组圆弧
@@ -2458,6 +2484,7 @@ Public Class AddDxf
     ''' <param name="Arc">Entity.Arc() 定义中心，半径，起点角度，终点角度，所在图层，线型，线型比例</param>
     ''' <remarks></remarks>
     Public Sub AddArc(ByVal Arc As Entity.ARC())
+        Using New InvariantNumbers
         If Arc Is Nothing Then Exit Sub
 
         For i = 0 To UBound(Arc)
@@ -2505,6 +2532,7 @@ Public Class AddDxf
             CopyToEntities(CircleStr)
 
         Next
+        End Using
     End Sub
     ''' <summary>
     ''' 添加文字标注
@@ -2512,6 +2540,7 @@ Public Class AddDxf
     ''' <param name="Text">Entity.Text  包括文字内容，插入点，文字高度，文字宽度，角度，字样类型</param>
     ''' <remarks></remarks>
     Public Sub AddText(ByVal Text As Entity.Text)
+        Using New InvariantNumbers
 
         ' Empty text writes nothing. InsertPt must be set, because this overload does not check
         ' it.
@@ -2583,6 +2612,7 @@ Public Class AddDxf
 
         CopyToEntities(TEXT1)
 
+        End Using
     End Sub
     ''' <summary>
     ''' 添加一组文字标注
@@ -2590,6 +2620,7 @@ Public Class AddDxf
     ''' <param name="Text">Entity.Text 包括文字内容，插入点，文字高度，文字宽度，角度，字样类型</param>
     ''' <remarks></remarks>
     Public Sub AddText(ByVal Text() As Entity.Text)
+        Using New InvariantNumbers
         If Text Is Nothing Then Exit Sub
 
         For j = 0 To UBound(Text)
@@ -2653,9 +2684,11 @@ Public Class AddDxf
 
         Next
 
+        End Using
     End Sub
 
     Public Sub InsertFai(ByVal Pt() As Double, ByVal Diameter As Integer, Optional ByVal Height As Double = 2, Optional ByVal ScaleK As Double = 1, Optional ByVal Angle As Double = 0, Optional ByVal Grade As Short = 0)
+        Using New InvariantNumbers
         ' The angle comes in radians and is written in degrees.
         Angle = Angle * 180 / 4 / Math.Atan(1)
         If Pt Is Nothing Then Exit Sub
@@ -2705,6 +2738,7 @@ Public Class AddDxf
         CopyToEntities(Arr)
 
 
+        End Using
     End Sub
     ''' <summary>
     ''' FAI must not be Nothing.

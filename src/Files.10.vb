@@ -319,6 +319,7 @@ Partial Public Class Files
     ''' one style per block font style, the shape entry, and then ENDTAB.
     ''' </summary>
     Public Shared Function TableText(ByVal CTR As Entity.ControlDWG) As String()
+        Using New InvariantNumbers
         Dim Tmp1(11) As String
         Tmp1(0) = "0"
         Tmp1(1) = "TABLE"
@@ -403,6 +404,7 @@ Partial Public Class Files
         B(29) = "ENDTAB"
         Tmp1 = Maths.Array.AddArray(Tmp1, B)
         TableText = Tmp1
+        End Using
     End Function
 
     ''' <summary>

@@ -5,6 +5,7 @@ Partial Public Class Files
     ''' and CTR.SysData.Data are read directly, so neither may be Nothing.
     ''' </summary>
     Public Shared Function Header(ByVal CTR As Entity.ControlDWG) As String()
+        Using New InvariantNumbers
         ' The upper bound 987 is sized exactly to the assignments below. Adding or removing a
         ' header variable means changing this bound by a multiple of two and renumbering every
         ' later index. A slot that is never assigned stays Nothing, and the code/value pairing
@@ -1058,5 +1059,6 @@ Partial Public Class Files
         strs(986) = "0"
         strs(987) = "ENDSEC"
         Return strs
+        End Using
     End Function
 End Class

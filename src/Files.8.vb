@@ -8,6 +8,7 @@ Partial Public Class Files
     ''' value assigned.
     ''' </summary>
     Public Shared Function TABLES(ByVal CTR As ControlDWG) As String()
+        Using New InvariantNumbers
         ' 10001 slots is working space only. The hand-filled part ends at index 1545 when
         ' ArrowBlock is empty, 1591 for any other name and 1711 for "ARR-1", so the fixed size is
         ' never reached.
@@ -1995,6 +1996,7 @@ Partial Public Class Files
         DI6.CopyTo(TT, L + 1)
 
         Return TT
+        End Using
     End Function
 
 

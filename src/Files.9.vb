@@ -6,6 +6,7 @@ Partial Public Class Files
     ''' built in a fixed 10001-slot buffer.
     ''' </summary>
     Public Shared Function TableDim(ByVal CTR As Entity.ControlDWG) As String()
+        Using New InvariantNumbers
         '' 标注样式设置
         Dim DxfText(10000) As String
         '' 生成标注样式代码
@@ -1071,5 +1072,6 @@ Partial Public Class Files
 
         Return DxfText
 
+        End Using
     End Function
 End Class

@@ -5,6 +5,7 @@ Partial Public Class Files
     ''' must follow the last table entry; it does not close the BLOCKS section itself.
     ''' </summary>
     Public Shared Function StartBLOCKS(ByVal CTR As Entity.ControlDWG) As String()
+        Using New InvariantNumbers
         'This function writes the start values of the BLOCKS section
         '---------------------------------------------------------------------------
         StartBLOCKS = _
@@ -142,6 +143,7 @@ Partial Public Class Files
         ReDim Preserve StartBLOCKS(n + y + 1)
         FI.CopyTo(StartBLOCKS, n + 1)
 
+        End Using
     End Function
 
 End Class

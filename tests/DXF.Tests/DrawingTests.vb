@@ -77,4 +77,23 @@ Public Class DrawingTests
         Next
         Assert.Empty(Used.GroupBy(Function(H) H).Where(Function(G) G.Count > 1).Select(Function(G) G.Key))
     End Sub
+
+    ''' <summary>
+    ''' Where the regional settings take a comma as the decimal separator, the file still gets
+    ''' points, and the thread keeps its own culture.
+    ''' </summary>
+    <Fact>
+    Public Sub NumbersTakeAPointUnderACommaCulture()
+        Dim Own As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            Dim CTR As New ControlDWG With {.BlockFontStyle = {New TextFontStyle With {.StyleName = "Bar", .TextH = 2.5}}}
+            Dim R As DxfRead = DxfRead.Draw(CTR, Sub(A) Shapes.AddEveryKind(A, CTR))
+            Assert.DoesNotContain(R.Values, Function(V) V.Contains(","))
+            Assert.DoesNotContain(Files.TABLES(CTR), Function(V) V IsNot Nothing AndAlso V.Contains(","))
+            Assert.Equal("it-IT", Threading.Thread.CurrentThread.CurrentCulture.Name)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Own
+        End Try
+    End Sub
 End Class
