@@ -79,9 +79,13 @@ Module ModuloGestionFile
                     Dim filename As String
                     filename = System.IO.Path.GetFileName(importa.FileName)
                     ' The destination is built by concatenation, which relies on the trailing
-                    ' backslash set above. If the file already exists, CopyFile throws, and
-                    ' nothing here catches it.
-                    My.Computer.FileSystem.CopyFile(importa.FileName, importa.InitialDirectory & filename)
+                    ' backslash set above. A mask of the same name is replaced; a file picked from
+                    ' the masks folder itself cannot be copied onto itself, and that is reported.
+                    Try
+                        My.Computer.FileSystem.CopyFile(importa.FileName, importa.InitialDirectory & filename, True)
+                    Catch ex As IOException
+                        MsgBox(ex.Message, , "Importa Maschera")
+                    End Try
                 End If
                 ' True means a file was chosen, even if the user answered No and nothing was
                 ' copied.
