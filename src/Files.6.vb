@@ -255,7 +255,7 @@ Partial Public Class Files
         StringArray(224) = "2"
         StringArray(225) = "none_device"
         StringArray(226) = "4"
-        StringArray(227) = "ANSI_A_(8.50_x_11.00_Inches"
+        StringArray(227) = "ANSI_A_(8.50_x_11.00_Inches)"
         StringArray(228) = "6"
         StringArray(229) = ""
         ' Paper size 44 by 45 in millimetres: 8.5 in × 25.4 = 215.9 and 11 in × 25.4 = 279.4,
