@@ -1538,7 +1538,6 @@ Public Class AddDxf
     ''' </summary>
     Private Function UserArrow() As String()
         Dim ArrowDim2(63) As String
-        Dim ArrowDim() As String
 
 
         ArrowDim2(0) = "0"
@@ -1606,10 +1605,9 @@ Public Class AddDxf
         ArrowDim2(61) = CTR.ArrowSize
         ArrowDim2(62) = "50"
         ArrowDim2(63) = Me.DimAngle2
-        ArrowDim = ArrowDim2
 
         Hn = Hn + 2
-        Return ArrowDim
+        Return ArrowDim2
     End Function
 
     ''' <summary>
@@ -1772,9 +1770,7 @@ Public Class AddDxf
     ''' <remarks></remarks>
     Public Property HandleNum() As Integer
         Get
-            Dim HInt As Integer
-            HInt = mhandlenum
-            Return HInt
+            Return mhandlenum
         End Get
         Set(ByVal value As Integer)
             mhandlenum = value
@@ -2695,7 +2691,7 @@ Public Class AddDxf
         If Grade = 0 Then
             If Diameter <= 10 Then Grade = 1 Else Grade = 2
         End If
-        Dim strfai As String, Arr() As String, FAIStr As String
+        Dim strfai As String, FAIStr As String
         If Grade = 1 Then FAIStr = "I" Else FAIStr = "II"
         strfai = "F" & FAIStr & Diameter
         Dim BlockScale As Double = ScaleK '按1确定的
@@ -2734,8 +2730,7 @@ Public Class AddDxf
         FAI(26) = "43"
         FAI(27) = BlockScale
 
-        Arr = FAI
-        CopyToEntities(Arr)
+        CopyToEntities(FAI)
 
 
         End Using
@@ -2785,8 +2780,7 @@ Public Class AddDxf
         If CTR.Unit = ControlDWG.DrawingUnit.Meter Then D1 = FormatCurrency(D1, 0)
         If CTR.Unit = ControlDWG.DrawingUnit.Centimeter Then D1 = FormatCurrency(D1, 1)
         If CTR.Unit = ControlDWG.DrawingUnit.Millimeter Then D1 = FormatCurrency(D1, 3)
-        Dim D1String As String = D1
-        Return D1String
+        Return D1
 
     End Function
     ''' <summary>
