@@ -308,7 +308,7 @@ Partial Public Class Files
         ' origin. Its handles are 901 to 903 ("385" to "387"), and its owner is Hex(806) = "326".
         ' GetFI8, GetFI10 and GetFI12 share this exact layout and differ only in name, text and
         ' handle numbers.
-        Dim StrH As String() = New String(65) {}
+        Dim StrH(65) As String
         StrH(0) = "0" : StrH(1) = "BLOCK" : StrH(2) = "5"
         ' The group 330 owner is the handle of this block's BLOCK_RECORD. The TEXT entity inside
         ' repeats the same owner, so both must change together.
@@ -329,7 +329,7 @@ Partial Public Class Files
         ' Text height is 75% of the dimension text height, so DimTextH 2.5 gives 1.875. Group 41
         ' is the width factor, 0.8 here, which narrows the glyphs. Group 7 names the text style
         ' "Greeks", which must exist in the file's style table.
-        StrH(45) = CStr(ctr.DimTextH * 0.75) : StrH(46) = "1" : StrH(47) = "F6"
+        StrH(45) = ctr.DimTextH * 0.75 : StrH(46) = "1" : StrH(47) = "F6"
         StrH(48) = "41" : StrH(49) = "0.8" : StrH(50) = "7"
         StrH(51) = "Greeks" : StrH(52) = "100" : StrH(53) = "AcDbText"
         StrH(54) = "0" : StrH(55) = "ENDBLK" : StrH(56) = "5"
@@ -345,7 +345,7 @@ Partial Public Class Files
     ''' is 808 ("328").
     ''' </summary>
     Public Shared Function GetFI8(ByVal ctr As Entity.ControlDWG) As String()
-        Dim StrH As String() = New String(65) {}
+        Dim StrH(65) As String
         StrH(0) = "0" : StrH(1) = "BLOCK" : StrH(2) = "5"
         StrH(3) = Hex(904) : StrH(4) = "330" : StrH(5) = Hex(808)
         StrH(6) = "100" : StrH(7) = "AcDbEntity" : StrH(8) = "8"
@@ -361,7 +361,7 @@ Partial Public Class Files
         StrH(36) = "100" : StrH(37) = "AcDbText" : StrH(38) = "10"
         StrH(39) = "0" : StrH(40) = "20" : StrH(41) = "0"
         StrH(42) = "30" : StrH(43) = "0" : StrH(44) = "40"
-        StrH(45) = CStr(ctr.DimTextH * 0.75) : StrH(46) = "1" : StrH(47) = "F8"
+        StrH(45) = ctr.DimTextH * 0.75 : StrH(46) = "1" : StrH(47) = "F8"
         StrH(48) = "41" : StrH(49) = "0.8" : StrH(50) = "7"
         StrH(51) = "Greeks" : StrH(52) = "100" : StrH(53) = "AcDbText"
         StrH(54) = "0" : StrH(55) = "ENDBLK" : StrH(56) = "5"
@@ -376,7 +376,7 @@ Partial Public Class Files
     ''' is 810 ("32A").
     ''' </summary>
     Public Shared Function GetFI10(ByVal ctr As Entity.ControlDWG) As String()
-        Dim StrH As String() = New String(65) {}
+        Dim StrH(65) As String
         StrH(0) = "0" : StrH(1) = "BLOCK" : StrH(2) = "5"
         StrH(3) = Hex(907) : StrH(4) = "330" : StrH(5) = Hex(810)
         StrH(6) = "100" : StrH(7) = "AcDbEntity" : StrH(8) = "8"
@@ -392,7 +392,7 @@ Partial Public Class Files
         StrH(36) = "100" : StrH(37) = "AcDbText" : StrH(38) = "10"
         StrH(39) = "0" : StrH(40) = "20" : StrH(41) = "0"
         StrH(42) = "30" : StrH(43) = "0" : StrH(44) = "40"
-        StrH(45) = CStr(ctr.DimTextH * 0.75) : StrH(46) = "1" : StrH(47) = "F10"
+        StrH(45) = ctr.DimTextH * 0.75 : StrH(46) = "1" : StrH(47) = "F10"
         StrH(48) = "41" : StrH(49) = "0.8" : StrH(50) = "7"
         StrH(51) = "Greeks" : StrH(52) = "100" : StrH(53) = "AcDbText"
         StrH(54) = "0" : StrH(55) = "ENDBLK" : StrH(56) = "5"
@@ -409,7 +409,7 @@ Partial Public Class Files
     ''' every other handle written.
     ''' </summary>
     Public Shared Function GetFI12(ByVal ctr As Entity.ControlDWG) As String()
-        Dim StrH As String() = New String(65) {}
+        Dim StrH(65) As String
         StrH(0) = "0" : StrH(1) = "BLOCK" : StrH(2) = "5"
         StrH(3) = Hex(721) : StrH(4) = "330" : StrH(5) = Hex(712)
         StrH(6) = "100" : StrH(7) = "AcDbEntity" : StrH(8) = "8"
@@ -425,7 +425,7 @@ Partial Public Class Files
         StrH(36) = "100" : StrH(37) = "AcDbText" : StrH(38) = "10"
         StrH(39) = "0" : StrH(40) = "20" : StrH(41) = "0"
         StrH(42) = "30" : StrH(43) = "0" : StrH(44) = "40"
-        StrH(45) = CStr(ctr.DimTextH * 0.75) : StrH(46) = "1" : StrH(47) = "F12"
+        StrH(45) = ctr.DimTextH * 0.75 : StrH(46) = "1" : StrH(47) = "F12"
         StrH(48) = "41" : StrH(49) = "0.8" : StrH(50) = "7"
         StrH(51) = "Greeks" : StrH(52) = "100" : StrH(53) = "AcDbText"
         StrH(54) = "0" : StrH(55) = "ENDBLK" : StrH(56) = "5"

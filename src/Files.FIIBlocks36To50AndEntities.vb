@@ -81,8 +81,7 @@ Partial Public Class Files
         GetFII50 = str
     End Function
     Public Shared Function StartENTITIES() As String()
-        Dim str() As String = Nothing
-        ReDim str(5)
+        Dim str(5) As String
         ' ENDSEC comes first and closes the section that is still open, so callers must not write
         ' their own ENDSEC before this.
         str(0) = "0" : str(1) = "ENDSEC"
